@@ -90,7 +90,7 @@ Public Class Form_Lanzador_Instalador
     Private Sub botSAL_Click(sender As Object, e As EventArgs) Handles botSAL.Click
 
         'Si el usuario esta seguro de que quiere salir
-        If MsgBox(V_MensajeSalir, MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, V_MensajeSalirTitulo) = MsgBoxResult.Yes Then
+        If MsgBox(V_MensajeSalir, MsgBoxStyle.Question + MsgBoxStyle.YesNo, V_MensajeSalirTitulo) = MsgBoxResult.Yes Then
             'Cerramos la aplicacion
             Me.Close()
         End If
@@ -148,6 +148,7 @@ Public Class Form_Lanzador_Instalador
         End If
 
         If Not System.IO.Directory.Exists(V_Carpeta_Actual) Then
+            V_Carpeta_Actual = ""
             For V_Numero = 0 To V_DatosNombreEjecutable.Count - 2
                 V_Carpeta_Actual &= V_DatosNombreEjecutable(V_Numero) & "\"
             Next
