@@ -36,7 +36,8 @@ Public Class Clase_Lanzador_Instalador
 
     Private Sub prc_ProcesoBackground()
 
-        Dim V_Instalador As String = V_Carpeta_Actual & V_Aplicacion & ".exe"
+        'Con otro nombre que el del lanzador, que suele estar en esa misma carpeta con el nombre del producto
+        Dim V_Instalador As String = V_Carpeta_Actual & V_Aplicacion & "_Instalador.exe"
         Dim V_Argumentos As String
 
         Try

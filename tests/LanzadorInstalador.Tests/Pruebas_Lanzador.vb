@@ -72,14 +72,14 @@ Public Class Pruebas_Lanzador
 
 #Region "Ayudas"
 
-    ''' <summary>Copia el lanzador como Nombre, con su .config apuntando al servidor, y lo ejecuta.</summary>
-    Private Sub prc_Lanzar(Nombre As String)
+    ''' <summary>Copia el lanzador como Nombre en Carpeta, con su .config apuntando al servidor, y lo ejecuta.</summary>
+    Private Sub prc_Lanzar(Nombre As String, Optional Carpeta As String = Nothing)
 
-        Dim V_Exe As String = Path.Combine(V_Carpeta, Nombre)
+        Dim V_Exe As String = Path.Combine(If(Carpeta, V_Carpeta), Nombre)
 
         File.Copy(Path.Combine(AppContext.BaseDirectory, "LanzadorInstalador.exe"), V_Exe)
         For Each V_Dll In Directory.GetFiles(AppContext.BaseDirectory, "System.*.dll")
-            File.Copy(V_Dll, Path.Combine(V_Carpeta, Path.GetFileName(V_Dll)))
+            File.Copy(V_Dll, Path.Combine(Path.GetDirectoryName(V_Exe), Path.GetFileName(V_Dll)))
         Next
         File.WriteAllText(V_Exe & ".config", File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "LanzadorInstalador.exe.config")).Replace("http://localhost:8080/", V_Url))
 
@@ -178,14 +178,15 @@ Public Class Pruebas_Lanzador
     <InlineData("TICTAC_FICHAJE.exe", "", "TICTAC_FICHAJE", "/DIR=C:\Software WELTEVAN\TICTAC FICHAJE")>
     Public Sub Descarga_GuardaYEjecutaElInstalador(Nombre As String, Descargas As String, Aplicacion As String, Argumentos As String)
 
-        ' Sin Downloads se descarga en Documentos, que en Mono es el propio HOME.
+        ' Sin Downloads se descarga en Documentos, que en Mono es el propio HOME. El lanzador está en
+        ' esa misma carpeta, como cuando el usuario lo ha descargado allí.
         Dim V_Destino = Path.Combine(V_Home, Descargas)
         Directory.CreateDirectory(V_Destino)
-        prc_Lanzar(Nombre)
+        prc_Lanzar(Nombre, V_Destino)
 
         Assert.True(V_Lanzador.WaitForExit(30000))
-        Assert.Equal(V_Instalador, File.ReadAllBytes(Path.Combine(V_Destino, Aplicacion & ".exe")))
-        Dim V_Log = Path.Combine(V_Destino, Aplicacion & ".exe.log")
+        Assert.Equal(V_Instalador, File.ReadAllBytes(Path.Combine(V_Destino, Aplicacion & "_Instalador.exe")))
+        Dim V_Log = Path.Combine(V_Destino, Aplicacion & "_Instalador.exe.log")
         fnc_Esperar(Function() File.Exists(V_Log) AndAlso File.ReadAllLines(V_Log).SequenceEqual(Argumentos.Split("|"c)))
         Assert.Equal(Argumentos.Split("|"c), File.ReadAllLines(V_Log))
 
