@@ -135,7 +135,7 @@ Public Class Form_Lanzador_Instalador
         Dim V_DatosNombreEjecutable() As String
         Dim V_NombreEjecutable As String
 
-        V_DatosNombreEjecutable = System.Windows.Forms.Application.ExecutablePath.ToString.Split("\"c)
+        V_DatosNombreEjecutable = System.Windows.Forms.Application.ExecutablePath.Split("\"c)
         ' The last piece after splitting on "\" is the bare file name.
         V_NombreEjecutable = V_DatosNombreEjecutable(V_DatosNombreEjecutable.Count - 1)
 
